@@ -1,0 +1,1 @@
+<%@ Application Inherits="openCgmSchool_en.WebApiApplication" %>
