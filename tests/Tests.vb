@@ -4,7 +4,7 @@ Public Class Tests
     Public Sub Base64RoundTripsUtf8AndRejectsMalformedInput()
         Dim text = "Schüler – 学校"
         Dim encoded = openCgmSchool_en.Common.Base64.Base64Encode(text)
-        Assert.Equal(Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(text)), encoded)
+        Assert.Equal("U2Now7xsZXIg4oCTIOWtpuagoQ==", encoded)
         Assert.Equal(text, openCgmSchool_en.Common.Base64.Base64Decode(encoded))
         Assert.Throws(Of FormatException)(Function() openCgmSchool_en.Common.Base64.Base64Decode("not base64!"))
     End Sub
