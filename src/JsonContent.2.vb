@@ -18,11 +18,11 @@ Public Class JsonContent
     End Sub
 
     Protected Overrides Function SerializeToStreamAsync(ByVal stream As Stream, ByVal context As System.Net.TransportContext) As System.Threading.Tasks.Task
-        Dim Jw As New JsonTextWriter(New StreamWriter(stream)) With {.Formatting = Formatting.Indented}
-        jTokenValue.WriteTo(Jw)
+        Dim jsonWriter As New JsonTextWriter(New StreamWriter(stream)) With {.Formatting = Formatting.Indented}
+        jTokenValue.WriteTo(jsonWriter)
         ' Flush pushes buffered text into the stream; the writers are never closed, so without it
         ' output is lost and the stream stays open.
-        Jw.Flush()
+        jsonWriter.Flush()
         Return Threading.Tasks.Task.FromResult(Of Object)(Nothing)
     End Function
 

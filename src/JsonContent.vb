@@ -15,12 +15,12 @@ Public Class JsonContent : Inherits HttpContent
     End Sub
 
     Protected Overrides Function SerializeToStreamAsync(ByVal stream As Stream, ByVal context As TransportContext) As Threading.Tasks.Task
-        Dim jsonTWr As JsonTextWriter = New JsonTextWriter(New StreamWriter(stream)) With {.Formatting = Formatting.Indented}
+        Dim jsonWriter As JsonTextWriter = New JsonTextWriter(New StreamWriter(stream)) With {.Formatting = Formatting.Indented}
 
-        Me.jTokenValue.WriteTo(jsonTWr)
+        Me.jTokenValue.WriteTo(jsonWriter)
         ' The writer is never closed, so this Flush pushes its buffered text into the stream;
         ' without it the body arrives empty or cut short.
-        jsonTWr.Flush()
+        jsonWriter.Flush()
 
         Return Threading.Tasks.Task.FromResult(Of Object)(Nothing)
     End Function
